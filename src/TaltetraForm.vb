@@ -2,13 +2,13 @@ Imports System.IO
 
 Public Class TaltetraForm
 
-    Private ReadOnly butStdCol As Object
-    Private ReadOnly butHighlightCol As Object
-    Private ReadOnly butSelectCol As Object
-    Private ReadOnly progressBackCol As Object
-    Private ReadOnly backCol As Object
-    Private ReadOnly learnMoreHighlightCol As Object
-    Private ReadOnly learnMoreStdCol As Object
+    Private ReadOnly butStdCol As Object = Color.FromArgb(200, 200, 200)
+    Private ReadOnly butHighlightCol As Object = Color.White
+    Private ReadOnly butSelectCol As Object = Color.Orange
+    Private ReadOnly progressBackCol As Object = Color.Transparent
+    Private ReadOnly backCol As Object = Color.Black
+    Private ReadOnly learnMoreHighlightCol As Object = Color.White
+    Private ReadOnly learnMoreStdCol As Object = Color.GreenYellow
 
     Private Const TitleText As String = "Welcome to the Taltetra Corporate installer"
     Private Const TitleTwoText As String = "Please choose your installation type"
@@ -25,8 +25,8 @@ Public Class TaltetraForm
     Private Const servInfoHeight As Integer = 140
     Private Const clientInfoHeight As Integer = 160
     Private Const progressInfoPanelHeight As Integer = 120
-    Private ReadOnly ExtendedSize As System.Drawing.Size
-    Private ReadOnly CollapsedSize As System.Drawing.Size
+    Private ReadOnly ExtendedSize As System.Drawing.Size = New System.Drawing.Size(598, 538)
+    Private ReadOnly CollapsedSize As System.Drawing.Size = New System.Drawing.Size(598, 414)
     ''' <summary>
     ''' Guards against starting a second install while one is in progress. It is cleared on every
     ''' cancel path and by FinishedRunning.
@@ -304,7 +304,7 @@ Public Class TaltetraForm
         Me.Close()
     End Sub
 
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If down IsNot Nothing Then
             down.close()
         End If

@@ -6,13 +6,14 @@ Public Class TaltetraMessageBox
     End Sub
 
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoBut.Click
-        Me.DialogResult = System.Windows.Forms.DialogResult.No
+        ' NoBut is the OK button when it stands alone.
+        Me.DialogResult = If(YesBut.Visible, System.Windows.Forms.DialogResult.No, System.Windows.Forms.DialogResult.OK)
         Me.Close()
     End Sub
 
     ''' <summary>
     ''' Shows the dialog modally and returns its DialogResult. Type 4 asks yes or no and type 0
-    ''' shows only OK; any other type keeps the buttons as the last call left them.
+    ''' shows only OK, which answers DialogResult.OK; any other type keeps the buttons as the last call left them.
     ''' </summary>
     Public Function Show(ByVal text As String, Optional ByVal title As String = Nothing, Optional ByVal type As Integer = 0, Optional ByRef serverInstallLocation As String = Nothing)
         textArea.Text = text
@@ -41,6 +42,8 @@ Public Class TaltetraMessageBox
 
 
         Me.Text = "Taltetra Message"
+        ' Mono keeps the last answer of this reused box, and closing it with X would return that again.
+        DialogResult = DialogResult.None
         ShowDialog()
         ' The caller's location changes only when the box names an existing folder, so a bad entry
         ' leaves it as it was.
