@@ -271,16 +271,17 @@ Public Class Downloader
             LogFile.LogMessage(type & "back installing=" & fileName, False)
 
             Dim Args As String
+            'the folders end in \, which is doubled so that it doesn't escape the closing quote.
             If type = CLIENT Then
 
                 'starts the client installer, based on the quiet option
                 If Not showDownloadProgress Then
-                    Args = "/qn APPDIR=""" & Downloader.IMPEROLOCATION & Downloader.IMPEROCLIENTDIRECTORY & """"
+                    Args = "/qn APPDIR=""" & Downloader.IMPEROLOCATION & Downloader.IMPEROCLIENTDIRECTORY & "\"""
                 Else
-                    Args = "APPDIR=""" & Downloader.IMPEROLOCATION & Downloader.IMPEROCLIENTDIRECTORY & """"
+                    Args = "APPDIR=""" & Downloader.IMPEROLOCATION & Downloader.IMPEROCLIENTDIRECTORY & "\"""
                 End If
             Else
-                Args = "/passive APPDIR=""" & Downloader.IMPEROLOCATION & Downloader.IMPEROSERVERDIRECTORY & """"
+                Args = "/passive APPDIR=""" & Downloader.IMPEROLOCATION & Downloader.IMPEROSERVERDIRECTORY & "\"""
             End If
 
             Dim installProcess As Process = Process.Start(tempAddress & fileName, Args)

@@ -15,7 +15,15 @@ Public Class Utils
         ' Makes a real request, and ResponseUri is the address after any redirects that were
         ' followed.
         Dim myReq As System.Net.WebRequest = System.Net.HttpWebRequest.Create(url)
-        Dim rsp As System.Net.WebResponse = myReq.GetResponse
+        Dim rsp As System.Net.WebResponse
+        Try
+            rsp = myReq.GetResponse
+        Catch ex As System.Net.WebException
+            ' A site that can't be reached gives Nothing, which Downloader.download checks for; an
+            ' error page still names the address that the redirects led to.
+            If ex.Response Is Nothing Then Return Nothing
+            rsp = ex.Response
+        End Try
         ResponseURI = rsp.ResponseUri.AbsoluteUri
         rsp.Close()
         rsp = Nothing
