@@ -103,6 +103,9 @@ Public Class Downloader
     Public Sub New(ByRef formIn As TaltetraForm, ByVal typeIn As Integer)
         form = formIn
         type = typeIn
+        'a new install run, so neither part of it has finished yet
+        serverFinished = False
+        clientFinished = False
         backWorker.WorkerSupportsCancellation = True
         If type = SERVER Then
             clientDownloader = New Downloader(formIn, 1)

@@ -36,6 +36,21 @@ Friend Module Ui
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
+    ''' <summary>Runs body on the program's main form, shown as the program shows it, then closes it.</summary>
+    Sub OnMainForm(ByVal body As Action(Of BellaNo.TaltetraForm))
+        Run(Sub()
+                Dim form = BellaNo.My.Forms.TaltetraForm
+                form.Show()
+                Application.DoEvents()
+                Try
+                    body(form)
+                Finally
+                    form.Close()
+                    BellaNo.My.Forms.TaltetraForm = Nothing
+                End Try
+            End Sub)
+    End Sub
+
     Sub PumpUntil(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 30)
         Dim deadline = Date.Now.AddSeconds(seconds)
         While Not condition()
