@@ -13,7 +13,8 @@ Public Class TaltetraMessageBox
 
     ''' <summary>
     ''' Shows the dialog modally and returns its DialogResult. Type 4 asks yes or no and type 0
-    ''' shows only OK, which answers DialogResult.OK; any other type keeps the buttons as the last call left them.
+    ''' shows only OK, which answers DialogResult.OK; any other type keeps the buttons as the last
+    ''' call left them.
     ''' </summary>
     Public Function Show(ByVal text As String, Optional ByVal title As String = Nothing, Optional ByVal type As Integer = 0, Optional ByRef serverInstallLocation As String = Nothing)
         textArea.Text = text

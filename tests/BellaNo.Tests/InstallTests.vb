@@ -22,6 +22,7 @@ Public MustInherit Class InstallTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If site IsNot Nothing Then site.Kill()
+        Directory.Delete(InstallFolder, True)
     End Sub
 
     Friend Shared Function FreePort() As Integer
