@@ -341,10 +341,21 @@ Public Class Downloader
             LogFile.LogMessage(type & "waiting for server service to start", False)
             'fresh taltetra installs do not run the server instantly.
             Dim serverController As New ServiceController("TaltetraServerSVC")
-            If Not (serverController.Status = ServiceControllerStatus.Running) Then
-                serverController.Start()
-                serverController.WaitForStatus(ServiceControllerStatus.Running, New TimeSpan(0, 0, 5))
-            End If
+            Try
+                If Not (serverController.Status = ServiceControllerStatus.Running) Then
+                    serverController.Start()
+                    serverController.WaitForStatus(ServiceControllerStatus.Running, New TimeSpan(0, 0, 60))
+                End If
+            Catch ex As System.ServiceProcess.TimeoutException
+                'a service that hasn't started in the 60 seconds the message gives fails the install
+                LogFile.errorMessage("ERROR Installation Failed - " & ex.Message)
+                serverInstalled = -1
+                serverFinished = True
+                checkFinished()
+                Exit Sub
+            Finally
+                serverController.Dispose()
+            End Try
 
             backWorker.Dispose()
             backWorker = New BackgroundWorker

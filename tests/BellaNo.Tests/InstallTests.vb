@@ -163,4 +163,44 @@ Public Class ManagementTests
                           Assert.NotEqual("Starting Console Management Interface.", form.progressText.Text)
                       End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ServiceStartingInSixSecondsStillStartsConsole()
+        InstallWithService(TimeSpan.FromSeconds(6), Sub(form)
+                                                        Ui.PumpUntil(Function() form.IsDisposed, 60)
+                                                        Assert.Equal("Starting Console Management Interface.", form.progressText.Text)
+                                                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ServiceNotStartingInAMinuteFailsWithoutConsole()
+        InstallWithService(TimeSpan.FromHours(1), Sub(form)
+                                                      Dim errorShown = False
+                                                      Ui.WhenBoxShown(Sub(box)
+                                                                          errorShown = box.textArea.Text.StartsWith("Error - ")
+                                                                          box.NoBut.PerformClick()
+                                                                      End Sub)
+                                                      Ui.PumpUntil(Function() Not form.progressInstallBar.Visible, 90)
+                                                      Assert.True(errorShown)
+                                                      Assert.False(form.IsDisposed)
+                                                      Assert.NotEqual("Starting Console Management Interface.", form.progressText.Text)
+                                                  End Sub)
+    End Sub
+
+    ''' <summary>Answers Yes to a management install whose service reaches Running startTime after
+    ''' Start, then runs check.</summary>
+    Private Sub InstallWithService(ByVal startTime As TimeSpan, ByVal check As Action(Of BellaNo.TaltetraForm))
+        StartSite(Setup)
+        Call New System.ServiceProcess.ServiceController("TaltetraServerSVC").Stop()
+        System.ServiceProcess.ServiceController.StartTime = startTime
+        Try
+            Ui.OnMainForm(Sub(form)
+                              Ui.WhenBoxShown(Sub(box) box.YesBut.PerformClick())
+                              form.serverAndclientBtn.PerformClick()
+                              check(form)
+                          End Sub)
+        Finally
+            System.ServiceProcess.ServiceController.StartTime = TimeSpan.Zero
+        End Try
+    End Sub
 End Class
