@@ -208,6 +208,10 @@ Public Class Downloader
 
             'if possible delete the file so can be reattempted
             deleteincompleteFile(tempAddress & fileName)
+            'this part has ended; a server that failed to download never fetches its client
+            If type = SERVER Then serverInstalled = -1
+            clientFinished = True
+            checkFinished()
             Exit Sub
         End If
         LogFile.LogMessage(type & " download finished - installing", False)
@@ -417,6 +421,8 @@ Public Class Downloader
             form.progressPercent.Text = String.Empty
             'if possible delete the file so can be reattempted
             deleteincompleteFile(tempAddress & fileName)
+            clientFinished = True
+            checkFinished()
             Exit Sub
         End If
         LogFile.LogMessage(type & "client install complete", False)
