@@ -331,6 +331,7 @@ Public Class Downloader
             form.progressInstallBar.Value = 0
             'if possible delete the file so can be reattempted
             deleteincompleteFile(tempAddress & fileName)
+            serverInstalled = -1
         End If
 
         LogFile.LogMessage(type & "server install complete", False)

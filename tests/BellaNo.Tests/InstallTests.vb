@@ -165,6 +165,29 @@ Public Class ManagementTests
     End Sub
 
     <Fact>
+    Public Sub BrokenServerSetupOverOldInstallFailsWithoutConsole()
+        Dim broken = Path.Combine(InstallFolder, "broken-setup.exe")
+        File.WriteAllText(broken, "not a setup")
+        StartSite(broken)
+        For Each program In {Installed("Taltetra Server", "TaltetraServer.exe"), Installed("Taltetra Client", "TaltetraConsoleShortcut.exe")}
+            Directory.CreateDirectory(Path.GetDirectoryName(program))
+            File.Copy(Setup, program)
+        Next
+        Ui.OnMainForm(Sub(form)
+                          Ui.WhenBoxShown(Sub(box) box.YesBut.PerformClick())
+                          form.serverAndclientBtn.PerformClick()
+                          Dim errors = 0
+                          Ui.WhenBoxShown(Sub(box)
+                                              errors += 1
+                                              box.NoBut.PerformClick()
+                                          End Sub, True)
+                          Ui.PumpUntil(Function() Not form.progressInstallBar.Visible, 60)
+                          Assert.Equal(1, errors)
+                          Assert.False(form.IsDisposed)
+                      End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ServiceStartingInSixSecondsStillStartsConsole()
         InstallWithService(TimeSpan.FromSeconds(6), Sub(form)
                                                         Ui.PumpUntil(Function() form.IsDisposed, 60)

@@ -7,6 +7,7 @@ Imports System.Threading
 Friend Module Ui
     Private ReadOnly work As New BlockingCollection(Of Action)
     Private ReadOnly worker As Thread = StartWorker()
+    Private ReadOnly boxTimers As New List(Of System.Windows.Forms.Timer)
 
     Private Function StartWorker() As Thread
         Dim t As New Thread(Sub()
@@ -45,6 +46,8 @@ Friend Module Ui
                 Try
                     body(form)
                 Finally
+                    boxTimers.ForEach(Sub(timer) timer.Dispose())
+                    boxTimers.Clear()
                     form.Close()
                     BellaNo.My.Forms.TaltetraForm = Nothing
                 End Try
@@ -60,16 +63,18 @@ Friend Module Ui
         End While
     End Sub
 
-    ''' <summary>Does action to the program's message box once it is shown modally.</summary>
-    Sub WhenBoxShown(ByVal action As Action(Of BellaNo.TaltetraMessageBox))
+    ''' <summary>Does action to the program's message box once it is shown modally, or to every box
+    ''' shown until the main form is closed.</summary>
+    Sub WhenBoxShown(ByVal action As Action(Of BellaNo.TaltetraMessageBox), Optional ByVal everyBox As Boolean = False)
         Dim timer As New System.Windows.Forms.Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
                                    Dim box = BellaNo.My.Forms.TaltetraMessageBox
                                    If box.Visible Then
-                                       timer.Stop()
+                                       If Not everyBox Then timer.Stop()
                                        action(box)
                                    End If
                                End Sub
+        boxTimers.Add(timer)
         timer.Start()
     End Sub
 End Module
