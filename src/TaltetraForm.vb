@@ -159,7 +159,7 @@ Public Class TaltetraForm
         End If
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub TaltetraForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim xPos, yPos As Integer
         Dim myScreen As System.Windows.Forms.Screen
 
@@ -304,7 +304,7 @@ Public Class TaltetraForm
         Me.Close()
     End Sub
 
-    Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub TaltetraForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If down IsNot Nothing Then
             down.close()
         End If
@@ -319,7 +319,7 @@ Public Class TaltetraForm
         CloseButton.ForeColor = Drawing.Color.DimGray
     End Sub
 
-    Private Sub Form1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
+    Private Sub TaltetraForm_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseMove
         If e.Button.Equals(MouseButtons.Left) Then
             ' Adds the cursor's offset from the grab point, so the grabbed spot stays under the
             ' pointer. The form has no border, so this is its only way to be moved. Only presses
@@ -328,14 +328,14 @@ Public Class TaltetraForm
         End If
     End Sub
 
-    Private Sub Form1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
+    Private Sub TaltetraForm_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
         If e.Button.Equals(MouseButtons.Left) Then
             mouseStartLocation = e.Location
             mouseDragging = True
         End If
     End Sub
 
-    Private Sub Form1_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
+    Private Sub TaltetraForm_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseUp
         If e.Button.Equals(MouseButtons.Left) Then
             mouseDragging = False
         End If

@@ -1,11 +1,11 @@
 Public Class TaltetraMessageBox
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles YesBut.Click
+    Private Sub YesBut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles YesBut.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.Yes
         Me.Close()
     End Sub
 
-    Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoBut.Click
+    Private Sub NoBut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NoBut.Click
         ' NoBut is the OK button when it stands alone.
         Me.DialogResult = If(YesBut.Visible, System.Windows.Forms.DialogResult.No, System.Windows.Forms.DialogResult.OK)
         Me.Close()
