@@ -108,7 +108,7 @@ Public Class Downloader
         clientFinished = False
         backWorker.WorkerSupportsCancellation = True
         If type = SERVER Then
-            clientDownloader = New Downloader(formIn, 1)
+            clientDownloader = New Downloader(formIn, CLIENT)
             clientDownloader.showDownloadProgress = False
             serverInstalled = 0
         Else
@@ -470,7 +470,7 @@ Public Class Downloader
     Friend Sub close()
         'if the server is running we alert the user to close the server window and then click ok. This hugely increases reliability of server service start (due to port) and in general reliability of client install.
         While backWorker.IsBusy
-            TaltetraMessageBox.Show(TaltetraSetupRunning, Nothing, 0, Nothing)
+            TaltetraMessageBox.Show(TaltetraSetupRunning, Nothing, MessageBoxButtons.OK, Nothing)
             Threading.Thread.Sleep(ASEC)
 
         End While

@@ -54,9 +54,9 @@ Public Class TaltetraForm
                         Exit Sub
                     End If
                 End If
-                ' Type 2 marks a management install; FinishedRunning checks this value to decide
+                ' SERVER marks a management install; FinishedRunning checks this value to decide
                 ' whether to start the console.
-                down = New Downloader(Me, 2)
+                down = New Downloader(Me, Downloader.SERVER)
                 down.download()
                 LogFile.LogMessage("end server")
             Else
@@ -101,8 +101,8 @@ Public Class TaltetraForm
                     Exit Sub
                 End If
             End If
-            ' Type 1 marks a worker install, which never starts the console when it finishes.
-            down = New Downloader(Me, 1)
+            ' CLIENT marks a worker install, which never starts the console when it finishes.
+            down = New Downloader(Me, Downloader.CLIENT)
             down.download()
             LogFile.LogMessage("end client")
         Else
@@ -148,10 +148,10 @@ Public Class TaltetraForm
         location = Downloader.IMPEROLOCATION & Downloader.IMPEROCLIENTDIRECTORY & Downloader.IMPEROCLIENTFILENAME
         ' Only a successful management install launches the console, and only if the file exists;
         ' the form then closes itself. A failed or worker install leaves the form open.
-        If down.type = 2 Then 'and file exists
+        If down.type = Downloader.SERVER Then 'and file exists
             If Not failed Then
                 If File.Exists(location) Then
-                    progressText.Text = "Starting Console Management Interface."
+                    progressText.Text = Downloader.startingInterfaceStr
                     oProcess = Process.Start(location)
                     Me.Close()
                 End If

@@ -12,22 +12,22 @@ Public Class TaltetraMessageBox
     End Sub
 
     ''' <summary>
-    ''' Shows the dialog modally and returns its DialogResult. Type 4 asks yes or no and type 0
-    ''' shows only OK, which answers DialogResult.OK; any other type keeps the buttons as the last
-    ''' call left them.
+    ''' Shows the dialog modally and returns its DialogResult. MessageBoxButtons.YesNo asks yes or
+    ''' no and MessageBoxButtons.OK shows only OK, which answers DialogResult.OK; any other type
+    ''' keeps the buttons as the last call left them.
     ''' </summary>
-    Public Function Show(ByVal text As String, Optional ByVal title As String = Nothing, Optional ByVal type As Integer = 0, Optional ByRef serverInstallLocation As String = Nothing)
+    Public Function Show(ByVal text As String, Optional ByVal title As String = Nothing, Optional ByVal type As Integer = MessageBoxButtons.OK, Optional ByRef serverInstallLocation As String = Nothing)
         textArea.Text = text
         AddressBox.Visible = False
         folderBut.Visible = False
 
         Select Case type
-            Case 4 'is a yes or no question
+            Case MessageBoxButtons.YesNo 'is a yes or no question
 
                 YesBut.Visible = True
                 NoBut.Text = "No"
                 NoBut.Location = New System.Drawing.Point(167, 216)
-            Case 0 ' just an Ok message
+            Case MessageBoxButtons.OK ' just an Ok message
 
                 YesBut.Visible = False
                 NoBut.Text = "OK"
