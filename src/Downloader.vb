@@ -441,7 +441,7 @@ Public Class Downloader
     Private Sub checkFinished()
         If clientFinished AndAlso (serverFinished OrElse showDownloadProgress) Then
             LogFile.LogMessage("A - servercode=" & serverInstalled, False)
-            form.finishedRunning(IIf(serverInstalled = -1, True, False))
+            form.finishedRunning(serverInstalled = -1)
             LogFile.LogMessage("B - servercode=" & serverInstalled, False)
         End If
     End Sub

@@ -135,7 +135,6 @@ Public Class TaltetraForm
     Friend Sub FinishedRunning(ByVal failed As Boolean)
         running = False
         Dim location As String
-        Dim oProcess As Process
 
         clientOnlyBut.ForeColor = butStdCol
         clientOnlyBut.FlatAppearance.BorderColor = backCol
@@ -152,7 +151,7 @@ Public Class TaltetraForm
             If Not failed Then
                 If File.Exists(location) Then
                     progressText.Text = Downloader.startingInterfaceStr
-                    oProcess = Process.Start(location)
+                    Process.Start(location)
                     Me.Close()
                 End If
             End If

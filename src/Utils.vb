@@ -26,8 +26,6 @@ Public Class Utils
         End Try
         ResponseURI = rsp.ResponseUri.AbsoluteUri
         rsp.Close()
-        rsp = Nothing
-        myReq = Nothing
         Return ResponseURI
     End Function
     ''' <summary>
