@@ -157,12 +157,12 @@ Public Class Downloader
         Try
             filereaderserv = New System.Net.WebClient
             AddHandler filereaderserv.DownloadFileCompleted, AddressOf Me.downloadComplete
-            If ShowDownloadProgress Then
+            If showDownloadProgress Then
                 AddHandler filereaderserv.DownloadProgressChanged, AddressOf downloadProgressChanged
             End If
 
             LogFile.LogMessage(type & " downloading", False)
-            filereaderserv.DownloadFileAsync(New Uri(downloadURL), tempAddress & filename)
+            filereaderserv.DownloadFileAsync(New Uri(downloadURL), tempAddress & fileName)
         Catch ex As HttpListenerException
             LogFile.errorMessage(type & "Error accessing " & downloadURL & " - " & ex.Message)
         Catch ex As Exception
@@ -180,7 +180,7 @@ Public Class Downloader
         'reports 5% when 0% completed- this ensures that is is drawn
         If e.ProgressPercentage = 100 OrElse e.ProgressPercentage > form.progressInstallBar.Value + 5 Then
             LogFile.LogMessage(type & "progress=" & e.ProgressPercentage, False)
-            If ShowDownloadProgress Then
+            If showDownloadProgress Then
                 form.progressText.Text = "Downloading - " & Utils.FormatFileSize(e.BytesReceived) & " of " & Utils.FormatFileSize(e.TotalBytesToReceive)
                 form.progressPercent.Text = e.ProgressPercentage & "%"
                 form.progressInstallBar.Value = e.ProgressPercentage
@@ -441,7 +441,7 @@ Public Class Downloader
     Private Sub checkFinished()
         If clientFinished AndAlso (serverFinished OrElse showDownloadProgress) Then
             LogFile.LogMessage("A - servercode=" & serverInstalled, False)
-            form.finishedRunning(serverInstalled = -1)
+            form.FinishedRunning(serverInstalled = -1)
             LogFile.LogMessage("B - servercode=" & serverInstalled, False)
         End If
     End Sub
@@ -492,7 +492,7 @@ Public Class Downloader
         End If
 
         'deletes incomplete current downloads so they aren't installed in the future.
-        deleteincompleteFile(tempAddress & filename)
+        deleteincompleteFile(tempAddress & fileName)
 
     End Sub
 End Class
