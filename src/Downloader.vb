@@ -97,7 +97,7 @@ Public Class Downloader
     'Raised when the background thread is completed
     Private backWorker As New BackgroundWorker
     Private form As TaltetraForm
-    Private filereaderserv As System.Net.WebClient
+    Private setupWebClient As System.Net.WebClient
     Private mytimer As New Timer
     Private showDownloadProgress As Boolean = True
     Public Sub New(ByRef formIn As TaltetraForm, ByVal typeIn As Integer)
@@ -155,14 +155,14 @@ Public Class Downloader
         End If
 
         Try
-            filereaderserv = New System.Net.WebClient
-            AddHandler filereaderserv.DownloadFileCompleted, AddressOf Me.downloadComplete
+            setupWebClient = New System.Net.WebClient
+            AddHandler setupWebClient.DownloadFileCompleted, AddressOf Me.downloadComplete
             If showDownloadProgress Then
-                AddHandler filereaderserv.DownloadProgressChanged, AddressOf downloadProgressChanged
+                AddHandler setupWebClient.DownloadProgressChanged, AddressOf downloadProgressChanged
             End If
 
             LogFile.LogMessage(type & " downloading", False)
-            filereaderserv.DownloadFileAsync(New Uri(downloadURL), tempAddress & fileName)
+            setupWebClient.DownloadFileAsync(New Uri(downloadURL), tempAddress & fileName)
         Catch ex As HttpListenerException
             LogFile.errorMessage(type & "Error accessing " & downloadURL & " - " & ex.Message)
         Catch ex As Exception
@@ -481,9 +481,9 @@ Public Class Downloader
             clientDownloader.close()
         End If
 
-        If (Not filereaderserv Is Nothing) Then
-            filereaderserv.CancelAsync()
-            filereaderserv.Dispose()
+        If (Not setupWebClient Is Nothing) Then
+            setupWebClient.CancelAsync()
+            setupWebClient.Dispose()
         End If
 
         If Not backWorker Is Nothing Then
