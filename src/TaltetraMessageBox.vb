@@ -16,7 +16,7 @@ Public Class TaltetraMessageBox
     ''' no and MessageBoxButtons.OK shows only OK, which answers DialogResult.OK; any other type
     ''' keeps the buttons as the last call left them.
     ''' </summary>
-    Public Function Show(ByVal text As String, Optional ByVal title As String = Nothing, Optional ByVal type As Integer = MessageBoxButtons.OK, Optional ByRef serverInstallLocation As String = Nothing)
+    Public Function Show(ByVal text As String, Optional ByVal title As String = Nothing, Optional ByVal type As Integer = MessageBoxButtons.OK, Optional ByRef installLocation As String = Nothing)
         textArea.Text = text
         AddressBox.Visible = False
         folderBut.Visible = False
@@ -34,8 +34,8 @@ Public Class TaltetraMessageBox
                 ' Centres the lone OK button across the form width and keeps its Y position.
                 NoBut.Location = New System.Drawing.Point(Me.Width / 2 - NoBut.Width / 2, NoBut.Location.Y)
         End Select
-        If serverInstallLocation IsNot Nothing Then
-            AddressBox.Text = serverInstallLocation
+        If installLocation IsNot Nothing Then
+            AddressBox.Text = installLocation
             AddressBox.Visible = True
             folderBut.Visible = True
             AutoSize = True
@@ -49,7 +49,7 @@ Public Class TaltetraMessageBox
         ' The caller's location changes only when the box names an existing folder, so a bad entry
         ' leaves it as it was.
         If checkGoodDirectory(AddressBox.Text) Then
-            serverInstallLocation = AddressBox.Text
+            installLocation = AddressBox.Text
         End If
         Return DialogResult
        
